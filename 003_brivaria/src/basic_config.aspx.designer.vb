@@ -37,7 +37,7 @@ Partial Public Class server_manager
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents HeaderFooter1 As Global.SiteFooter
+    Protected WithEvents HeaderFooter1 As Global.brivaria.SiteFooter
 
     '''<summary>
     '''Panel_Top control.

@@ -28,7 +28,7 @@ Partial Public Class blocked_rule
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents HeaderFooter1 As Global.SiteFooter
+    Protected WithEvents HeaderFooter1 As Global.brivaria.SiteFooter
 
     '''<summary>
     '''Panel_Top control.

@@ -13,7 +13,7 @@ Public Class blocked_rule_manager
 
     Protected WithEvents DropDownList_Profile_Status As Global.System.Web.UI.WebControls.DropDownList
     Protected WithEvents Panel_Top As Global.System.Web.UI.WebControls.Panel
-    Protected WithEvents HeaderFooter1 As Global.SiteFooter
+    Protected WithEvents HeaderFooter1 As Global.brivaria.SiteFooter
     Protected WithEvents Label1 As Global.System.Web.UI.WebControls.Label
     Protected WithEvents DataGridService As Global.System.Web.UI.WebControls.DataGrid
     Protected WithEvents Form1 As Global.System.Web.UI.HtmlControls.HtmlForm

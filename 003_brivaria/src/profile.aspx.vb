@@ -1,10 +1,10 @@
 Imports System.ComponentModel
 Imports System.Web.UI.WebControls
-Imports service.zalvidor
+Imports service.netshell
 
 Partial Class new_profile
 Inherits System.Web.UI.Page
-    Public _user_ds As service.zalvidor.user_ds
+    Public _user_ds As service.netshell.user_ds
     <DebuggerStepThrough()> _
     Private Sub InitializeComponent()
 
@@ -27,14 +27,14 @@ Inherits System.Web.UI.Page
         End If
 
         If Not IsPostBack Then
-            Dim ads As service.zalvidor.user_ds
+            Dim ads As service.netshell.user_ds
             ' The full account list is loaded for every user, because even non-administrators need
             ' their own login present in the list to select it.
-            ads = service.get_account("default@zalvidor", "<service-password>")
+            ads = service.get_account("default@netshell", "<service-password>")
 
             If Not IsNothing(ads) Then
                 If ads.tblAccount.Rows.Count > 0 Then
-                    Dim _tblAccount_Row As service.zalvidor.user_ds.tblAccountRow
+                    Dim _tblAccount_Row As service.netshell.user_ds.tblAccountRow
                     Dim j As Long
                     For j = 0 To ads.tblAccount.Rows.Count - 1
                         _tblAccount_Row = ads.tblAccount.Rows(j)
@@ -75,7 +75,7 @@ Inherits System.Web.UI.Page
                 If Not IsNothing(Request.QueryString("profile_key")) Then
                     Dim profile_key As String = Request.QueryString("profile_key")
                     ' The key must split on ";" into exactly two parts, and the second part is the
-                    ' login to select. For "x;joe@zalvidor" that is "joe@zalvidor". Any other part
+                    ' login to select. For "x;joe@netshell" that is "joe@netshell". Any other part
                     ' count leaves the default selection in place.
                     Dim Strings() As String = profile_key.Split(";")
                     If (Strings.Length = 2) Then
@@ -86,7 +86,7 @@ Inherits System.Web.UI.Page
 
                     DropDownListlogin.Enabled = True
                 Else
-                    DropDownListlogin.Items.FindByText("system@zalvidor").Selected = True
+                    DropDownListlogin.Items.FindByText("system@netshell").Selected = True
                 End If
                 Label_user_registration.Text = "User Profile"
                 DropDownListlogin.Enabled = True
@@ -138,11 +138,11 @@ Inherits System.Web.UI.Page
         DropDownListAllowCredits.SelectedIndex = -1
         DropDownListCountry.SelectedIndex = -1
         Label_message.Text = ""
-        Dim _user_ds As service.zalvidor.user_ds
-        _user_ds = service.get_account("default@zalvidor", "<service-password>")
+        Dim _user_ds As service.netshell.user_ds
+        _user_ds = service.get_account("default@netshell", "<service-password>")
         If Not IsNothing(_user_ds) Then
 
-            Dim _tblAccount_Row As service.zalvidor.user_ds.tblAccountRow
+            Dim _tblAccount_Row As service.netshell.user_ds.tblAccountRow
             _tblAccount_Row = _user_ds.tblAccount.FindByLoginID(key)
 
             If Not IsNothing(_tblAccount_Row) Then
@@ -187,8 +187,8 @@ Inherits System.Web.UI.Page
                     DropDownListAllowCredits.Items.FindByValue(_tblAccount_Row.Allow).Selected = True
                     TextBoxInboxRedirectKeyword.Text = _tblAccount_Row.Keyword
                     TextboxNotes.Text = _tblAccount_Row.Notes
-                    ' The "system@zalvidor" account never shows the admin panel.
-                    If key.Equals("system@zalvidor") Then
+                    ' The "system@netshell" account never shows the admin panel.
+                    If key.Equals("system@netshell") Then
                         PanelAdmin.Visible = False
                     Else
                         PanelAdmin.Visible = True
@@ -203,12 +203,12 @@ Inherits System.Web.UI.Page
     Private Sub Button_Register_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Register.Click
         ' The whole account set is fetched again, one row is edited, and the full set is sent back
         ' as XML.
-        _user_ds = service.get_account("default@zalvidor", "<service-password>")
+        _user_ds = service.get_account("default@netshell", "<service-password>")
         If Not IsNothing(_user_ds) Then
             ' Non-administrators always save to their own identity, whatever value the login list
             ' posts back.
             Dim login_id As String = selected_login()
-            Dim _tblAccount_Row As service.zalvidor.user_ds.tblAccountRow
+            Dim _tblAccount_Row As service.netshell.user_ds.tblAccountRow
             _tblAccount_Row = _user_ds.tblAccount.FindByLoginID(login_id)
 
             If Not IsNothing(_tblAccount_Row) Then
@@ -266,7 +266,7 @@ Inherits System.Web.UI.Page
                     End If
                     ' Repeats the admin panel rule from load_rec, since saving does not reload the
                     ' record.
-                    If DropDownListlogin.SelectedValue.Equals("system@zalvidor") Then
+                    If DropDownListlogin.SelectedValue.Equals("system@netshell") Then
                         PanelAdmin.Visible = False
                     Else
                         PanelAdmin.Visible = True
@@ -275,7 +275,7 @@ Inherits System.Web.UI.Page
                 End If
 
                 ' Whatever text set_account returns is shown to the user as its result.
-                Label_message.Text = "<center>" & service.set_account("default@zalvidor", "<service-password>", _user_ds.GetXml()) & "</center>"
+                Label_message.Text = "<center>" & service.set_account("default@netshell", "<service-password>", _user_ds.GetXml()) & "</center>"
             Else
                 Label_message.Text = "user '" & login_id & "' not exites"
             End If
