@@ -124,6 +124,7 @@ namespace brivaria
             }
             catch (Exception ex)
             {
+                if (ex is System.Threading.ThreadAbortException) Response.End();
                 ProjectData.SetProjectError(ex);
                 this.Response.Redirect("error.aspx?description=" + Information.Err().Description + "&url=" + Request.Url.ToString());
                 ProjectData.ClearProjectError();
@@ -228,6 +229,7 @@ namespace brivaria
             }
             catch (Exception ex)
             {
+                if (ex is System.Threading.ThreadAbortException) Response.End();
                 ProjectData.SetProjectError(ex);
                 this.Response.Redirect("error.aspx?description=" + Information.Err().Description + "&url=" + Request.Url.ToString());
                 ProjectData.ClearProjectError();

@@ -74,6 +74,7 @@ Partial Public Class server_manager
         Exit Sub
 
 ErrorHandler:
+        If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
         Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString)
 
     End Sub

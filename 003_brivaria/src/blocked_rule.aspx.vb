@@ -105,6 +105,7 @@ Public Class blocked_rule
 
         Exit Sub
 error_handler:
+        If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
         Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString)
     End Sub
 

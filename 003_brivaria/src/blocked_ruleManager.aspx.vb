@@ -99,6 +99,7 @@ Public Class blocked_rule_manager
         Exit Sub
 
 ErrorHandler:
+        If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
         ' Any runtime error in this method sends the browser to the error page with the error text
         ' and the current URL.
         Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString)
@@ -292,6 +293,7 @@ ErrorHandler:
         Exit Sub
 
 ErrorHandler:
+        If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
         Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString)
     End Sub
 

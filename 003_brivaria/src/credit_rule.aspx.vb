@@ -95,6 +95,7 @@ Partial Class credit_rule
 
         Exit Sub
 err_handler:
+        If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
         Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString)
     End Sub
 

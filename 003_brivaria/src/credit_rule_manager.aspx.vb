@@ -58,6 +58,7 @@ Partial Class credit_rule_manager
         Exit Sub
 
 error_handler:
+        If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
         Response.Redirect("error.aspx?description=" + Err.Description + "&url=" + Request.Url.ToString)
     End Sub
 
@@ -248,6 +249,7 @@ error_handler:
         Me.DataBind()
         Exit Sub
 error_handler:
+        If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
         Response.Redirect("error.aspx?description=" + Err.Description + "&url=" + Request.Url.ToString)
     End Sub
 

@@ -148,6 +148,7 @@ Partial Public Class profile_manager
 
         Exit Sub
 ErrorHandler:
+        If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
         ' The error text and the current URL travel to error.aspx in the query string.
         Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString())
     End Sub
@@ -506,6 +507,7 @@ ErrorHandler:
 
         Exit Sub
 ErrorHandler:
+        If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
         Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString())
     End Sub
 
