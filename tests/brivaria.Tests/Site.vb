@@ -101,7 +101,7 @@ Public Class Browser
     Public Function Field(ByVal name As String) As String
         For Each input As Match In Regex.Matches(Page, "<input[^>]*name=""" & Regex.Escape(name) & """[^>]*>")
             Dim type As String = Attribute(input.Value, "type")
-            If (type <> "checkbox" AndAlso type <> "radio") OrElse input.Value.Contains("checked=") Then Return If(Attribute(input.Value, "value"), "on")
+            If (type <> "checkbox" AndAlso type <> "radio") OrElse input.Value.Contains("checked=") Then Return If(Attribute(input.Value, "value"), If(type = "checkbox", "on", ""))
         Next
         Dim m As Match = Regex.Match(Page, "<select[^>]*name=""" & Regex.Escape(name) & """.*?</select>", RegexOptions.Singleline)
         Return Attribute(Regex.Match(m.Value, "<option[^>]*selected=[^>]*>").Value, "value")
