@@ -38,7 +38,7 @@ stop() {
 }
 trap stop EXIT INT TERM
 # Mono compiles the pages under TMPDIR: each running site gets its own.
-TMPDIR=$run/tmp MONO_IOMAP=all fastcgi-mono-server4 /applications=/:"$site" /socket=unix:"$run/fastcgi.sock" /printlog=false > "$run/mono.log" 2>&1 &
+TMPDIR=$run/tmp fastcgi-mono-server4 /applications=/:"$site" /socket=unix:"$run/fastcgi.sock" /printlog=false > "$run/mono.log" 2>&1 &
 nginx -p "$run" -c "$run/nginx.conf" -g 'daemon off;' &
 echo "brivaria: http://127.0.0.1:$port/login.aspx"
 wait
