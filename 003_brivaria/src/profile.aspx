@@ -78,7 +78,7 @@
       <tr><td><asp:Label id="Label7" runat="server">Inbox Redirect Keyword</asp:Label></td>
           <td><asp:TextBox id="TextBoxInboxRedirectKeyword" runat="server" /></td></tr>
       <tr><td><asp:Label id="Label6" runat="server">Notes</asp:Label></td>
-          <td><asp:TextBox id="TextboxNotes" runat="server" TextMode="MultiLine" /></td></tr>
+          <td><asp:TextBox id="TextboxNotes" runat="server" /></td></tr>
     </table>
   </asp:Panel>
   <asp:Button id="Button_Register" runat="server" Text="Save" />
