@@ -3,12 +3,6 @@ Imports Xunit
 <Collection("site")>
 Public Class AccountTests
 
-    Private Shared Function Admin() As Browser
-        Dim browser As New Browser()
-        browser.SignIn("system@netshell", "netshell-admin")
-        Return browser
-    End Function
-
     <Fact>
     Public Sub Profile_lets_a_user_see_and_save_only_their_own()
         Dim user As New Browser()
@@ -29,7 +23,7 @@ Public Class AccountTests
         user.Post("DropDownListlogin", "DropDownListlogin", "frank@netshell")
         Assert.Equal("Alice Walker", user.Field("TextBoxUserName"))
         user.Post("", "DropDownListlogin", "frank@netshell", "TextBoxCity", "Oslo", "Button_Register", "Save")
-        Dim admin As Browser = AccountTests.Admin()
+        Dim admin As Browser = Browser.Admin()
         admin.Get("profile.aspx?profile_key=web;frank@netshell")
         Assert.Equal("Sydney", admin.Field("TextBoxCity"))
         admin.Get("profile.aspx?profile_key=web;alice@netshell")
@@ -38,7 +32,7 @@ Public Class AccountTests
 
     <Fact>
     Public Sub Profile_lets_the_administrator_open_any_account_and_save_its_admin_fields()
-        Dim admin As Browser = AccountTests.Admin()
+        Dim admin As Browser = Browser.Admin()
         admin.Get("profile.aspx")
         Assert.Equal("system@netshell", admin.Field("DropDownListlogin"))
         Assert.Contains(">User Profile<", admin.Page)
@@ -65,7 +59,7 @@ Public Class AccountTests
 
     <Fact>
     Public Sub Profile_manager_lists_every_account_by_status_and_page()
-        Dim admin As Browser = AccountTests.Admin()
+        Dim admin As Browser = Browser.Admin()
         admin.Get("profile_manager.aspx")
         Assert.Contains("user use 0 credits till now.<", admin.Page)
         Assert.Contains("user use 3 credits till now, and 7  credits are left in account.", admin.Page)
@@ -84,7 +78,7 @@ Public Class AccountTests
 
     <Fact>
     Public Sub Profile_manager_edit_opens_the_row_in_the_profile_page()
-        Dim admin As Browser = AccountTests.Admin()
+        Dim admin As Browser = Browser.Admin()
         admin.Get("profile_manager.aspx")
         admin.Post(admin.Target("bob@netshell", "edit"))
         Assert.Contains("profile.aspx?profile_key=web;bob@netshell", Uri.UnescapeDataString(admin.Url))
@@ -93,7 +87,7 @@ Public Class AccountTests
 
     <Fact>
     Public Sub Profile_manager_resets_and_removes_within_the_filter_and_spares_the_administrator()
-        Dim admin As Browser = AccountTests.Admin()
+        Dim admin As Browser = Browser.Admin()
         admin.Get("profile_manager.aspx")
         admin.Post("DropDownList_Profile_Status", "DropDownList_Profile_Status", "active profiles")
         admin.Post(admin.Target("frank@netshell", "reset"))
@@ -113,7 +107,7 @@ Public Class AccountTests
 
     <Fact>
     Public Sub Profile_manager_signs_out_anybody_else_whose_postback_changes_nothing()
-        Dim admin As Browser = AccountTests.Admin()
+        Dim admin As Browser = Browser.Admin()
         admin.Get("profile_manager.aspx")
         Dim user As New Browser()
         user.SignIn("alice@netshell", "alice-pass")

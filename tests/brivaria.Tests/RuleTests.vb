@@ -3,15 +3,9 @@ Imports Xunit
 <Collection("site")>
 Public Class RuleTests
 
-    Private Shared Function Admin() As Browser
-        Dim browser As New Browser()
-        browser.SignIn("system@netshell", "netshell-admin")
-        Return browser
-    End Function
-
     <Fact>
     Public Sub Credit_rule_opens_the_key_asked_for_and_loads_the_one_picked()
-        Dim admin As Browser = RuleTests.Admin()
+        Dim admin As Browser = Browser.Admin()
         admin.Get("credit_rule.aspx?key=2")
         Assert.Equal("+1*", admin.Field("TextBoxMsak"))
         Assert.Equal("1", admin.Field("TextBoxCredit"))
@@ -30,7 +24,7 @@ Public Class RuleTests
 
     <Fact>
     Public Sub Credit_rule_adds_a_rule_under_the_next_free_id_and_then_updates_it()
-        Dim admin As Browser = RuleTests.Admin()
+        Dim admin As Browser = Browser.Admin()
         admin.Get("credit_rule.aspx")
         admin.Post("", "TextBoxMsak", "+33*", "TextBoxCredit", "2", "TextBoxNotes", "France", "RadioButtonListIsActive", "true", "Button_Register", "Save")
         Assert.Contains("<center>settings saved</center>", admin.Page)
@@ -43,7 +37,7 @@ Public Class RuleTests
 
     <Fact>
     Public Sub Credit_rule_manager_filters_pages_edits_and_removes()
-        Dim admin As Browser = RuleTests.Admin()
+        Dim admin As Browser = Browser.Admin()
         admin.Get("credit_rule_manager.aspx")
         admin.Post(admin.Target("", "2"))
         Assert.Contains("Japan", admin.Page)
@@ -63,7 +57,7 @@ Public Class RuleTests
 
     <Fact>
     Public Sub Blocked_rule_opens_adds_under_the_next_free_id_and_updates()
-        Dim admin As Browser = RuleTests.Admin()
+        Dim admin As Browser = Browser.Admin()
         admin.Get("blocked_rule.aspx?key=2")
         Assert.Equal("+881*", admin.Field("TextBoxMsak"))
         admin.Post("DropDownListKey", "DropDownListKey", "3")
@@ -82,7 +76,7 @@ Public Class RuleTests
 
     <Fact>
     Public Sub Blocked_rule_manager_filters_pages_edits_and_removes()
-        Dim admin As Browser = RuleTests.Admin()
+        Dim admin As Browser = Browser.Admin()
         admin.Get("blocked_rule_manager.aspx")
         admin.Post(admin.Target("", "2"))
         Assert.Contains("premium services", admin.Page)

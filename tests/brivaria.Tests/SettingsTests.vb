@@ -3,15 +3,9 @@ Imports Xunit
 <Collection("site")>
 Public Class SettingsTests
 
-    Private Shared Function Admin() As Browser
-        Dim browser As New Browser()
-        browser.SignIn("system@netshell", "netshell-admin")
-        Return browser
-    End Function
-
     <Fact>
     Public Sub Service_manager_shows_and_saves_the_default_settings()
-        Dim admin As Browser = SettingsTests.Admin()
+        Dim admin As Browser = Browser.Admin()
         admin.Get("service_manager.aspx")
         Assert.Equal("127.0.0.1", admin.Field("TextBoxSMTP"))
         Assert.Equal("160", admin.Field("TextBoxMaxMsgLt"))
@@ -30,7 +24,7 @@ Public Class SettingsTests
 
     <Fact>
     Public Sub Admin_pages_sign_out_anybody_else_whose_postback_changes_nothing()
-        Dim admin As Browser = SettingsTests.Admin()
+        Dim admin As Browser = Browser.Admin()
         admin.Get("service_manager.aspx")
         Dim credit As String = admin.Field("TextBoxDefaultcredit")
         Dim user As New Browser()

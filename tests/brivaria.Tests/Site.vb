@@ -83,6 +83,13 @@ Public Class Browser
         Return Answer(client.PostAsync(action, New FormUrlEncodedContent(form)).Result)
     End Function
 
+    ''' <summary>A browser signed in as the administrator.</summary>
+    Public Shared Function Admin() As Browser
+        Dim browser As New Browser()
+        browser.SignIn("system@netshell", "netshell-admin")
+        Return browser
+    End Function
+
     Public Function SignIn(ByVal user As String, ByVal password As String) As String
         [Get]("login.aspx")
         Return Post("", "UserName", user, "UserPass", password, "ButtonLogin", "Sign in")
