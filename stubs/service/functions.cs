@@ -17,7 +17,8 @@ namespace service.netshell.functions
 
         public user_ds get_account(string user, string password)
         {
-            return find_user(user, password) == null ? null : read(new user_ds(), accounts);
+            user_ds.tblAccountRow row = find_user(user, password);
+            return row == null ? null : (user_ds)row.Table.DataSet;
         }
 
         public string set_account(string user, string password, string xml)

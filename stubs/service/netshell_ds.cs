@@ -21,7 +21,7 @@ namespace service.netshell
 
         public class tblDefaultDataTable : typed_table
         {
-            public tblDefaultDataTable() : base("tblDefault", typeof(tblDefaultRow), "id", "smtp")
+            public tblDefaultDataTable() : base("tblDefault", typeof(tblDefaultRow), "id", 0, "smtp")
             {
                 add_column("max_message_length", 0);
                 add_column("credit", 0);
@@ -51,7 +51,7 @@ namespace service.netshell
 
         public class rule_table : typed_table
         {
-            protected rule_table(string name, System.Type row_type) : base(name, row_type, "id", "mask", "note")
+            protected rule_table(string name, System.Type row_type) : base(name, row_type, "id", 0, "mask", "note")
             {
                 add_column("is_rule_active", false);
             }

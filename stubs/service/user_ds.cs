@@ -17,8 +17,8 @@ namespace service.netshell
 
         public class tblAccountDataTable : typed_table
         {
-            public tblAccountDataTable() : base("tblAccount", typeof(tblAccountRow),
-                "LoginID", "Password", "FirstName", "LastName", "Title", "CompanyName", "Address", "City", "State",
+            public tblAccountDataTable() : base("tblAccount", typeof(tblAccountRow), "LoginID", "",
+                "Password", "FirstName", "LastName", "Title", "CompanyName", "Address", "City", "State",
                 "Country", "PostalCode", "WorkPhone", "WorkExtension", "HomePhone", "FaxNumber", "MobilePhone",
                 "ConnectionMode", "Notes", "Keyword")
             {
@@ -61,16 +61,16 @@ namespace service.netshell
         }
     }
 
-    // A table whose rows are of one typed row class, keyed by its first column; the other text
+    // A table whose rows are of one typed row class, keyed by its first column; its text
     // columns and those that add_column adds are never null.
     public class typed_table : DataTable
     {
         private readonly Type row_type;
 
-        protected typed_table(string name, Type row_type, string key, params string[] text_columns) : base(name)
+        protected typed_table(string name, Type row_type, string key, object key_default, params string[] text_columns) : base(name)
         {
             this.row_type = row_type;
-            PrimaryKey = new[] { key == "id" ? add_column("id", 0) : add_column(key, "") };
+            PrimaryKey = new[] { add_column(key, key_default) };
             foreach (string column in text_columns)
             {
                 add_column(column, "");
