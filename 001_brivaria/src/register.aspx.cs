@@ -126,7 +126,7 @@ namespace brivaria
             {
                 if (ex is System.Threading.ThreadAbortException) Response.End();
                 ProjectData.SetProjectError(ex);
-                this.Response.Redirect("error.aspx?description=" + Information.Err().Description + "&url=" + Request.Url.ToString());
+                this.Response.Redirect("error.aspx?description=" + Server.UrlEncode(Information.Err().Description) + "&url=" + Server.UrlEncode(Request.Url.ToString()));
                 ProjectData.ClearProjectError();
             }
         }
@@ -216,6 +216,8 @@ namespace brivaria
                                 s_mail.Credentials = (System.Net.ICredentialsByHost)System.Net.CredentialCache.DefaultCredentials;
                             }
                             s_mail.Send(m_mail);
+                            m_mail.Dispose();
+                            s_mail.Dispose();
                         }
 
                        Response.Redirect("profile_manager.aspx");
@@ -231,7 +233,7 @@ namespace brivaria
             {
                 if (ex is System.Threading.ThreadAbortException) Response.End();
                 ProjectData.SetProjectError(ex);
-                this.Response.Redirect("error.aspx?description=" + Information.Err().Description + "&url=" + Request.Url.ToString());
+                this.Response.Redirect("error.aspx?description=" + Server.UrlEncode(Information.Err().Description) + "&url=" + Server.UrlEncode(Request.Url.ToString()));
                 ProjectData.ClearProjectError();
             }
         }

@@ -78,7 +78,7 @@ Exit Sub
 ' Any runtime error in Page_Load lands here and sends the user to the error page, with the error
 ' text and this page's URL in the query string.
 err:
-        Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString)
+        Response.Redirect("error.aspx?description=" & Server.UrlEncode(Err.Description) & "&url=" & Server.UrlEncode(Request.Url.ToString))
 
     End Sub
 

@@ -75,7 +75,7 @@ Partial Public Class server_manager
 
 ErrorHandler:
         If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
-        Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString)
+        Response.Redirect("error.aspx?description=" & Server.UrlEncode(Err.Description) & "&url=" & Server.UrlEncode(Request.Url.ToString))
 
     End Sub
 
@@ -103,7 +103,7 @@ ErrorHandler:
         Exit Sub
 
 ErrorHandler:
-        Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString)
+        Response.Redirect("error.aspx?description=" & Server.UrlEncode(Err.Description) & "&url=" & Server.UrlEncode(Request.Url.ToString))
 
     End Sub
 End Class

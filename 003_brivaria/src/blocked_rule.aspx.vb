@@ -106,7 +106,7 @@ Public Class blocked_rule
         Exit Sub
 error_handler:
         If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
-        Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString)
+        Response.Redirect("error.aspx?description=" & Server.UrlEncode(Err.Description) & "&url=" & Server.UrlEncode(Request.Url.ToString))
     End Sub
 
     ''' <summary>
@@ -219,7 +219,7 @@ error_handler:
 
         Exit Sub
 error_handler:
-        Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString)
+        Response.Redirect("error.aspx?description=" & Server.UrlEncode(Err.Description) & "&url=" & Server.UrlEncode(Request.Url.ToString))
 
     End Sub
 

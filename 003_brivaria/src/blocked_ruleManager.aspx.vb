@@ -102,7 +102,7 @@ ErrorHandler:
         If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
         ' Any runtime error in this method sends the browser to the error page with the error text
         ' and the current URL.
-        Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString)
+        Response.Redirect("error.aspx?description=" & Server.UrlEncode(Err.Description) & "&url=" & Server.UrlEncode(Request.Url.ToString))
 
     End Sub
 
@@ -183,7 +183,7 @@ ErrorHandler:
         Exit Sub
 
 ErrorHandler:
-        Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString)
+        Response.Redirect("error.aspx?description=" & Server.UrlEncode(Err.Description) & "&url=" & Server.UrlEncode(Request.Url.ToString))
     End Sub
 
     ''' <summary>
@@ -294,7 +294,7 @@ ErrorHandler:
 
 ErrorHandler:
         If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
-        Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString)
+        Response.Redirect("error.aspx?description=" & Server.UrlEncode(Err.Description) & "&url=" & Server.UrlEncode(Request.Url.ToString))
     End Sub
 
     ''' <summary>
@@ -369,7 +369,7 @@ ErrorHandler:
         Exit Sub
 
 ErrorHandler:
-        Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString)
+        Response.Redirect("error.aspx?description=" & Server.UrlEncode(Err.Description) & "&url=" & Server.UrlEncode(Request.Url.ToString))
 
     End Sub
 

@@ -96,7 +96,7 @@ Partial Class credit_rule
         Exit Sub
 err_handler:
         If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
-        Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString)
+        Response.Redirect("error.aspx?description=" & Server.UrlEncode(Err.Description) & "&url=" & Server.UrlEncode(Request.Url.ToString))
     End Sub
 
     Private Sub DropDownListKey_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DropDownListKey.SelectedIndexChanged
@@ -186,6 +186,6 @@ err_handler:
 
         Exit Sub
 err_handler:
-        Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString)
+        Response.Redirect("error.aspx?description=" & Server.UrlEncode(Err.Description) & "&url=" & Server.UrlEncode(Request.Url.ToString))
     End Sub
 End Class

@@ -59,7 +59,7 @@ Partial Class credit_rule_manager
 
 error_handler:
         If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
-        Response.Redirect("error.aspx?description=" + Err.Description + "&url=" + Request.Url.ToString)
+        Response.Redirect("error.aspx?description=" + Server.UrlEncode(Err.Description) + "&url=" + Server.UrlEncode(Request.Url.ToString))
     End Sub
 
     ''' <summary>
@@ -125,7 +125,7 @@ error_handler:
         Me.DataBind()
         Exit Sub
 error_handler:
-        Response.Redirect("error.aspx?description=" + Err.Description + "&url=" + Request.Url.ToString)
+        Response.Redirect("error.aspx?description=" + Server.UrlEncode(Err.Description) + "&url=" + Server.UrlEncode(Request.Url.ToString))
     End Sub
 
     ''' <summary>
@@ -250,7 +250,7 @@ error_handler:
         Exit Sub
 error_handler:
         If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
-        Response.Redirect("error.aspx?description=" + Err.Description + "&url=" + Request.Url.ToString)
+        Response.Redirect("error.aspx?description=" + Server.UrlEncode(Err.Description) + "&url=" + Server.UrlEncode(Request.Url.ToString))
     End Sub
 
     ''' <summary>
@@ -314,7 +314,7 @@ error_handler:
         Me.DataBind()
         Exit Sub
 error_handler:
-        Response.Redirect("error.aspx?description=" + Err.Description + "&url=" + Request.Url.ToString)
+        Response.Redirect("error.aspx?description=" + Server.UrlEncode(Err.Description) + "&url=" + Server.UrlEncode(Request.Url.ToString))
 
     End Sub
 

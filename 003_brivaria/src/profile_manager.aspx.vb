@@ -150,7 +150,7 @@ Partial Public Class profile_manager
 ErrorHandler:
         If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
         ' The error text and the current URL travel to error.aspx in the query string.
-        Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString())
+        Response.Redirect("error.aspx?description=" & Server.UrlEncode(Err.Description) & "&url=" & Server.UrlEncode(Request.Url.ToString()))
     End Sub
 
     Private Sub DropDownList_Profile_type_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DropDownList_Profile_Status.SelectedIndexChanged
@@ -298,7 +298,7 @@ ErrorHandler:
 
         Exit Sub
 ErrorHandler:
-        Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString())
+        Response.Redirect("error.aspx?description=" & Server.UrlEncode(Err.Description) & "&url=" & Server.UrlEncode(Request.Url.ToString()))
     End Sub
 
     Private Sub ItemCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs) Handles DataGridService.ItemCommand
@@ -508,7 +508,7 @@ ErrorHandler:
         Exit Sub
 ErrorHandler:
         If TypeOf Err.GetException() Is System.Threading.ThreadAbortException Then Response.End()
-        Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString())
+        Response.Redirect("error.aspx?description=" & Server.UrlEncode(Err.Description) & "&url=" & Server.UrlEncode(Request.Url.ToString()))
     End Sub
 
     Private Sub PageIndexChanged(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridPageChangedEventArgs) Handles DataGridService.PageIndexChanged
@@ -647,7 +647,7 @@ ErrorHandler:
 
         Exit Sub
 ErrorHandler:
-        Response.Redirect("error.aspx?description=" & Err.Description & "&url=" & Request.Url.ToString())
+        Response.Redirect("error.aspx?description=" & Server.UrlEncode(Err.Description) & "&url=" & Server.UrlEncode(Request.Url.ToString()))
     End Sub
 
     ''' <summary>

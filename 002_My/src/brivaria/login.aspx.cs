@@ -184,7 +184,7 @@ namespace brivaria
             catch (Exception ex1)
             {
                 ProjectData.SetProjectError(ex1);
-                Response.Redirect("error.aspx?description=" + Information.Err().Description + "&url=" + Request.Url.ToString());
+                Response.Redirect("error.aspx?description=" + Server.UrlEncode(Information.Err().Description) + "&url=" + Server.UrlEncode(Request.Url.ToString()));
                 ProjectData.ClearProjectError();
             }
 		}
