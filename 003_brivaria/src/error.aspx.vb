@@ -20,13 +20,14 @@ Partial Class _error
 #End Region
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Shows whatever the redirecting page put in "url" and "description".
-        If Request.Params("url").Length > 0 Then
+        ' Shows whatever the redirecting page put in "url" and "description", where given. "url" is
+        ' read from the query string alone, since the server variables hold a URL of their own.
+        If Len(Request.QueryString("url")) > 0 Then
             ' Both values come from the request, so they are HTML-encoded before going into label
             ' markup.
-            Label5.Text = "<center> ERROR URL: " & Server.HtmlEncode(Request.Params("url").ToUpper) & "</center>"
+            Label5.Text = "<center> ERROR URL: " & Server.HtmlEncode(Request.QueryString("url").ToUpper) & "</center>"
         End If
-        If Request.Params("description").Length > 0 Then
+        If Len(Request.Params("description")) > 0 Then
             ' Appends, so the description appears below the URL line.
             Label5.Text = Label5.Text & "<center> <BR> Error : " & Server.HtmlEncode(Request.Params("description")) & "</center>"
         End If

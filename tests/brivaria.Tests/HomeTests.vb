@@ -46,7 +46,15 @@ Public Class HomeTests
     Public Sub Error_page_shows_the_url_and_description_it_is_given_encoded()
         Dim guest As New Browser()
         guest.Get("error.aspx?url=http://x/page.aspx&description=" & Uri.EscapeDataString("a ""b"" & c"))
-        Assert.Contains("ERROR URL: HTTP://X/PAGE.ASPX", guest.Page)
+        Assert.Contains("ERROR URL: HTTP://X/PAGE.ASPX</center>", guest.Page)
         Assert.Contains("Error : a &quot;b&quot; &amp; c", guest.Page)
+
+        ' Either value may be missing, as when the page is opened directly.
+        guest.Get("error.aspx?url=http://x/page.aspx")
+        Assert.Contains("ERROR URL: HTTP://X/PAGE.ASPX</center>", guest.Page)
+        Assert.DoesNotContain("Error :", guest.Page)
+        guest.Get("error.aspx")
+        Assert.Contains("The page could not do what was asked.", guest.Page)
+        Assert.DoesNotContain("ERROR URL", guest.Page)
     End Sub
 End Class
