@@ -28,8 +28,8 @@ Inherits System.Web.UI.Page
 
         If Not IsPostBack Then
             Dim ads As service.netshell.user_ds
-            ' The full account list is loaded for every user, because even non-administrators need
-            ' their own login present in the list to select it.
+            ' The account list is loaded for every user, because even non-administrators need
+            ' their own login present in the list to select it; they are given only that one.
             ads = service.get_account("default@netshell", "<service-password>")
 
             If Not IsNothing(ads) Then
@@ -38,7 +38,7 @@ Inherits System.Web.UI.Page
                     Dim j As Long
                     For j = 0 To ads.tblAccount.Rows.Count - 1
                         _tblAccount_Row = ads.tblAccount.Rows(j)
-                        If Not IsNothing(_tblAccount_Row) Then
+                        If Not IsNothing(_tblAccount_Row) AndAlso (isAdministrator() OrElse _tblAccount_Row.LoginID.Equals(User.Identity.Name)) Then
                             DropDownListlogin.Items.Add(_tblAccount_Row.LoginID)
                         End If
                     Next
@@ -76,11 +76,9 @@ Inherits System.Web.UI.Page
                     Dim profile_key As String = Request.QueryString("profile_key")
                     ' The key must split on ";" into exactly two parts, and the second part is the
                     ' login to select. For "x;joe@netshell" that is "joe@netshell". Any other part
-                    ' count leaves the default selection in place.
+                    ' count, or a login that is not listed, leaves the default selection in place.
                     Dim Strings() As String = profile_key.Split(";")
-                    If (Strings.Length = 2) Then
-                        ' The login must be one of the listed accounts, because FindByText returns
-                        ' Nothing when no item matches.
+                    If (Strings.Length = 2) AndAlso Not IsNothing(DropDownListlogin.Items.FindByText(Strings(UBound(Strings)))) Then
                         DropDownListlogin.Items.FindByText(Strings(UBound(Strings))).Selected = True
                     End If
 

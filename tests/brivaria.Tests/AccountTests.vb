@@ -10,6 +10,7 @@ Public Class AccountTests
         user.Get("profile.aspx")
         Assert.Contains(">My Profile<", user.Page)
         Assert.Equal("alice@netshell", user.Field("DropDownListlogin"))
+        Assert.DoesNotContain("frank@netshell", user.Page)
         Assert.Equal("Alice Walker", user.Field("TextBoxUserName"))
         Assert.DoesNotContain("PanelAdmin", user.Page)
 
@@ -19,15 +20,13 @@ Public Class AccountTests
         Assert.Equal("York", user.Field("TextBoxCity"))
         Assert.Equal("Italy", user.Field("DropDownListCountry"))
 
-        ' Another login posted in the locked list loads and saves the user's own profile again.
-        user.Post("DropDownListlogin", "DropDownListlogin", "frank@netshell")
-        Assert.Equal("Alice Walker", user.Field("TextBoxUserName"))
+        ' Another login, posted in the locked list that holds only the user's own, saves nothing.
         user.Post("", "DropDownListlogin", "frank@netshell", "TextBoxCity", "Oslo", "Button_Register", "Save")
         Dim admin As Browser = Browser.Admin()
         admin.Get("profile.aspx?profile_key=web;frank@netshell")
         Assert.Equal("Sydney", admin.Field("TextBoxCity"))
         admin.Get("profile.aspx?profile_key=web;alice@netshell")
-        Assert.Equal("Oslo", admin.Field("TextBoxCity"))
+        Assert.Equal("York", admin.Field("TextBoxCity"))
     End Sub
 
     <Fact>
