@@ -37,8 +37,8 @@ Public Class blocked_rule
             Dim dataset As service.netshell.netshell_ds = module_global.service.get_config(netshell_user, netshell_password)
 
             If IsNothing(dataset) = False Then
+                DropDownListKey.Items.Add("[new blocked rule]")
                 If dataset.tblBlockedRule.Rows.Count > 0 Then
-                    DropDownListKey.Items.Add("[new blocked rule]")
 
                     For i As Long = 0 To dataset.tblBlockedRule.Rows.Count - 1
 
@@ -85,10 +85,10 @@ Public Class blocked_rule
                     Dim key As String = Request.QueryString("key")
 
                     ' The value "new" is what the New Blocked Rule link passes, and it selects the
-                    ' placeholder.
+                    ' placeholder, as does a key that names no listed rule.
                     If key.Equals("new") = True Then
                         DropDownListKey.Items.FindByText("[new blocked rule]").Selected = True
-                    Else
+                    ElseIf IsNothing(DropDownListKey.Items.FindByText(key)) = False Then
                         DropDownListKey.Items.FindByText(key).Selected = True
                     End If
                 Else

@@ -39,10 +39,10 @@ Partial Class credit_rule
         If Not Me.IsPostBack Then
             dsConfig = module_global.service.get_config(netshell_user, netshell_password)
             If Not IsNothing(dsConfig) Then
+                ' The placeholder is added first, so it is item 0. It has no matching row, so
+                ' selecting it means "create a new rule".
+                DropDownListKey.Items.Add("[new credit rule]")
                 If dsConfig.tblCreditRule.Rows.Count > 0 Then
-                    ' The placeholder is added first, so it is item 0. It has no matching row, so
-                    ' selecting it means "create a new rule".
-                    DropDownListKey.Items.Add("[new credit rule]")
                     For i = 0 To dsConfig.tblCreditRule.Rows.Count - 1
                         r = dsConfig.tblCreditRule.Rows(i)
                         If Not IsNothing(r) Then DropDownListKey.Items.Add(r.id)
@@ -74,13 +74,14 @@ Partial Class credit_rule
             navbot.add_nav_item("Credit Rule Manager", "credit_rule_manager.aspx", 14, 150, "Hover", "#f5f5f5", "#dcdcdc", "#000000", "Verdana", "", 10, "glow", "", "sound/drip.au")
             Panelbot.Controls.Add(navbot)
             ' The query string decides the first selection. A missing key or "new" picks the
-            ' placeholder; any other value must match a listed id.
+            ' placeholder; any other value picks its listed id, or leaves the placeholder when
+            ' no id matches.
             If Not IsPostBack Then
                 If Not IsNothing(Request.QueryString("key")) Then
                     key = Request.QueryString("key")
                     If key.Equals("new") Then
                         DropDownListKey.Items.FindByText("[new credit rule]").Selected = True
-                    Else
+                    ElseIf Not IsNothing(DropDownListKey.Items.FindByText(key)) Then
                         DropDownListKey.Items.FindByText(key).Selected = True
                     End If
                 Else

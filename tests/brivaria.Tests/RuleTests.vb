@@ -92,3 +92,24 @@ Public Class RuleTests
         Assert.DoesNotContain("pay lines", admin.Page)
     End Sub
 End Class
+
+<Collection("own site")>
+Public Class FirstRuleTests
+
+    <Fact>
+    Public Sub Rule_pages_add_the_first_rule_once_every_rule_is_removed()
+        Dim admin As Browser = Browser.Admin(OwnSite.Port)
+        For Each kind As String In {"credit", "blocked"}
+            admin.Get(kind & "_rule_manager.aspx")
+            For i As Integer = 1 To 7
+                admin.Post(admin.Target("", "remove"))
+            Next
+            Assert.DoesNotContain(">remove<", admin.Page)
+            admin.Get(kind & "_rule.aspx")
+            Assert.Equal("[new " & kind & " rule]", admin.Field("DropDownListKey"))
+            admin.Post("", "TextBoxMsak", "+7*", "TextBoxCredit", "2", "RadioButtonListIsActive", "true", "Button_Register", "Save")
+            Assert.Contains("<center>settings saved</center>", admin.Page)
+            Assert.Equal("1", admin.Field("DropDownListKey"))
+        Next
+    End Sub
+End Class

@@ -15,6 +15,10 @@ Public Class Site
     Private ReadOnly server As Process
 
     Public Sub New()
+        Me.New(Port)
+    End Sub
+
+    Protected Sub New(ByVal port As Integer)
         Dim root As String = AppContext.BaseDirectory
         Do Until File.Exists(Path.Combine(root, "start.sh"))
             root = Path.GetDirectoryName(root.TrimEnd("/"c))
@@ -45,16 +49,39 @@ Public Class SiteCollection
 End Class
 
 ''' <summary>
+''' A second site, for tests that change the seed data beyond what the others expect.
+''' </summary>
+Public Class OwnSite
+    Inherits Site
+
+    Public Shadows Const Port As Integer = 8183
+
+    Public Sub New()
+        MyBase.New(Port)
+    End Sub
+End Class
+
+<CollectionDefinition("own site")>
+Public Class OwnSiteCollection
+    Implements ICollectionFixture(Of OwnSite)
+End Class
+
+''' <summary>
 ''' A new user's browser: keeps its cookies, follows redirects, and posts a page's form back with
 ''' the fields a browser would send.
 ''' </summary>
 Public Class Browser
     Private ReadOnly client As New HttpClient(New HttpClientHandler With {.CookieContainer = New CookieContainer()})
+    Private ReadOnly port As Integer
     Public Url As String
     Public Page As String
 
+    Public Sub New(Optional ByVal port As Integer = Site.Port)
+        Me.port = port
+    End Sub
+
     Public Function [Get](ByVal path As String) As String
-        Return Answer(client.GetAsync("http://127.0.0.1:" & Site.Port & "/" & path).Result)
+        Return Answer(client.GetAsync("http://127.0.0.1:" & port & "/" & path).Result)
     End Function
 
     ''' <summary>Posts the form back through target (a control's name, or "" for a button given among
@@ -84,8 +111,8 @@ Public Class Browser
     End Function
 
     ''' <summary>A browser signed in as the administrator.</summary>
-    Public Shared Function Admin() As Browser
-        Dim browser As New Browser()
+    Public Shared Function Admin(Optional ByVal port As Integer = Site.Port) As Browser
+        Dim browser As New Browser(port)
         browser.SignIn("system@netshell", "netshell-admin")
         Return browser
     End Function
