@@ -334,11 +334,13 @@ ErrorHandler:
                 ElseIf (e.CommandName = "remove") Then
                     ' The row is only marked deleted in the local dataset. The set_account call
                     ' below sends the whole dataset as XML. GetXml writes current rows only, so
-                    ' the removed account is simply absent from what is sent.
+                    ' the removed account is simply absent from what is sent. AcceptChanges then
+                    ' drops the deleted row, whose fields can't be read, before the grid is rebuilt.
                     remove_profile(e.CommandArgument, ds_user)
 
                     'now update dataset
                     module_global.service.set_account(netshell_user, netshell_password, ds_user.GetXml)
+                    ds_user.AcceptChanges()
                     ' Removing a row can leave fewer pages than the current index, so paging
                     ' restarts at the first page.
                     DataGridService.CurrentPageIndex = 0
@@ -399,6 +401,7 @@ ErrorHandler:
 
                     'now update dataset
                     module_global.service.set_account(netshell_user, netshell_password, ds_user.GetXml)
+                    ds_user.AcceptChanges()
                     DataGridService.CurrentPageIndex = 0
 
                 ElseIf (e.CommandName = "reset") Then
@@ -456,6 +459,7 @@ ErrorHandler:
 
                     'now update dataset
                     module_global.service.set_account(netshell_user, netshell_password, ds_user.GetXml)
+                    ds_user.AcceptChanges()
                     DataGridService.CurrentPageIndex = 0
 
                 ElseIf (e.CommandName = "reset") Then

@@ -1,7 +1,8 @@
 // Stand-in for the netshell service, which can't be had here. Its accounts and settings live in
 // memory, seeded at each start from accounts.xml and config.xml beside the site's assemblies. A
 // caller is let in when the account exists, is active and the password's MD5 hash is the stored
-// one; set_account and set_config replace the stored tables with what the XML holds.
+// one; set_account and set_config replace the stored tables with what the XML holds. Callers get
+// rows unchanged, as from a service that loaded them from its store.
 using System.Data;
 using System.IO;
 using System.Web;
@@ -83,6 +84,7 @@ namespace service.netshell.functions
         private static T read<T>(T data, string xml) where T : DataSet
         {
             data.ReadXml(new StringReader(xml));
+            data.AcceptChanges();
             return data;
         }
     }
