@@ -1,9 +1,9 @@
 #!/usr/bin/env bash
-# Serves the site (003_brivaria/src) on http://127.0.0.1:PORT/ (8080 unless given another):
+# Serves the site (folder brivaria) on http://127.0.0.1:PORT/ (8080 unless given another):
 # fastcgi-mono-server4 behind nginx, both on this machine. Ctrl-C or SIGTERM stops both.
 set -eu
 port=${1:-8080}
-site=$(cd "$(dirname "$0")/003_brivaria/src" && pwd)
+site=$(cd "$(dirname "$0")/brivaria" && pwd)
 run=$(mktemp -d)
 mkdir -p "$run/tmp"
 user=""
