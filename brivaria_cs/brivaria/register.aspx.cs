@@ -6,7 +6,6 @@ namespace brivaria
     using Microsoft.VisualBasic;
     using System;
     using System.Configuration;
-    using System.Data;
     using System.Diagnostics;
     using System.Net.Mail;
     using System.Net.Configuration;
@@ -97,8 +96,8 @@ namespace brivaria
         }
         private void Page_Init(object sender, System.EventArgs e)
         {
-            //'CODEGEN: This method call is required by the Web Form Designer
-            //'Do not modify it using the code editor.
+            // CODEGEN: This method call is required by the Web Form Designer
+            // Do not modify it using the code editor.
             this.InitializeComponent();
         }
         private void Page_Load(object sender, System.EventArgs e)
@@ -110,10 +109,10 @@ namespace brivaria
                 {
                     NavBar NavBar1 = new NavBar();
                     NavBar1.Font.Size = System.Web.UI.WebControls.FontUnit.XXSmall;
-                    NavBar1.add_nav_item("Home", "default.aspx", Conversions.ToString(14), Conversions.ToString(150), "Hover", "#f5f5f5", "#dcdcdc", "#000000", "Verdana", "", Conversions.ToString(10), "glow", "", "sound/drip.au");
-                    NavBar1.add_nav_item("Profile Manager", "profile_manager.aspx", Conversions.ToString(14), Conversions.ToString(150), "Hover", "#f5f5f5", "#dcdcdc", "#000000", "Verdana", "", Conversions.ToString(10), "glow", "", "sound/drip.au");
-                    NavBar1.add_nav_item("Service Manager", "service_manager.aspx", Conversions.ToString(14), Conversions.ToString(150), "Hover", "#f5f5f5", "#dcdcdc", "#000000", "Verdana", "", Conversions.ToString(10), "glow", "", "sound/drip.au");
-                    NavBar1.add_nav_item("Help [User Guide]", "UG001.pdf", Conversions.ToString(14), Conversions.ToString(150), "Hover", "#f5f5f5", "#dcdcdc", "#000000", "Verdana", "", Conversions.ToString(10), "glow", "", "sound/drip.au");
+                    NavBar1.add_nav_item("Home", "default.aspx", "14", "150", "Hover", "#f5f5f5", "#dcdcdc", "#000000", "Verdana", "", "10", "glow", "", "sound/drip.au");
+                    NavBar1.add_nav_item("Profile Manager", "profile_manager.aspx", "14", "150", "Hover", "#f5f5f5", "#dcdcdc", "#000000", "Verdana", "", "10", "glow", "", "sound/drip.au");
+                    NavBar1.add_nav_item("Service Manager", "service_manager.aspx", "14", "150", "Hover", "#f5f5f5", "#dcdcdc", "#000000", "Verdana", "", "10", "glow", "", "sound/drip.au");
+                    NavBar1.add_nav_item("Help [User Guide]", "UG001.pdf", "14", "150", "Hover", "#f5f5f5", "#dcdcdc", "#000000", "Verdana", "", "10", "glow", "", "sound/drip.au");
                     this.Panel_Top.Controls.Add(NavBar1);
                 }
                 else
@@ -148,7 +147,7 @@ namespace brivaria
                         Account_row.Password = System.Web.Security.FormsAuthentication.HashPasswordForStoringInConfigFile(this.TextBox_Password.Text, "MD5");
 
                         //----get first name & last name
-                        string[] strArrRet = this.TextBox_User_Name.Text.Trim().Split(Conversions.ToChar(" "));
+                        string[] strArrRet = this.TextBox_User_Name.Text.Trim().Split(' ');
                         if (strArrRet.Length > 1)
                         {
                             Account_row.FirstName = this.TextBox_User_Name.Text.Trim().Substring(0, this.TextBox_User_Name.Text.Trim().Length - strArrRet[Information.UBound(strArrRet, 1)].Length).Trim();
@@ -186,7 +185,7 @@ namespace brivaria
                         Account_row.Keyword = "";
                         Account_row.IsAccountActive = true;
                         Account_row.Title = "";
-                        u_ds.tblAccount.Rows.Add((DataRow)(Account_row));
+                        u_ds.tblAccount.Rows.Add(Account_row);
 
                         this.Label_message.Text = "<center>" + module_global.service.set_account(Conversions.ToString(module_global.netshell_user), Conversions.ToString(module_global.netshell_password), u_ds.GetXml()) + "</center>";
 
