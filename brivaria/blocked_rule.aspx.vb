@@ -28,8 +28,7 @@ Public Class blocked_rule
         On Error GoTo error_handler
 
         If User.Identity.IsAuthenticated = False Then
-            Dim redirect_url As String = "login.aspx?ReturnUrl=profile.aspx"
-            Response.Redirect(redirect_url)
+            Response.Redirect("login.aspx?ReturnUrl=profile.aspx")
         End If
 
         ' The list is filled only on the first request; postbacks keep it through view state.
