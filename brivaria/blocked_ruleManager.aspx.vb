@@ -111,7 +111,7 @@ ErrorHandler:
     ''' Rebuilds the grid's rows from a fresh copy of the configuration, filtered by the selected
     ''' status.
     ''' </summary>
-    Private Sub DropDownList_Profile_type_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DropDownList_Profile_Status.SelectedIndexChanged
+    Private Sub DropDownList_Profile_Status_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DropDownList_Profile_Status.SelectedIndexChanged
         On Error GoTo ErrorHandler
         Dim Netshell_dx As netshell_ds
         If DropDownList_Profile_Status.SelectedIndex = 0 Then 'All
@@ -200,7 +200,7 @@ ErrorHandler:
                 If e.CommandName = "edit" Then
                     Response.Redirect("blocked_rule.aspx?key=" + e.CommandArgument)
                 ElseIf e.CommandName = "remove" Then
-                    remove_profile(e.CommandArgument, Netshell_dx)
+                    remove_rule(e.CommandArgument, Netshell_dx)
                     ' GetXml writes only current rows, so the deleted rule is left out of the
                     ' saved configuration.
                     module_global.service.set_config(module_global.netshell_user, module_global.netshell_password, Netshell_dx.GetXml)
@@ -220,7 +220,7 @@ ErrorHandler:
                 If e.CommandName = "edit" Then
                     Response.Redirect("blocked_rule.aspx?key=" + e.CommandArgument)
                 ElseIf e.CommandName = "remove" Then
-                    remove_profile(e.CommandArgument, Netshell_dx)
+                    remove_rule(e.CommandArgument, Netshell_dx)
                     module_global.service.set_config(module_global.netshell_user, module_global.netshell_password, Netshell_dx.GetXml)
                     Me.DataGridService.CurrentPageIndex = 0
                 End If
@@ -257,7 +257,7 @@ ErrorHandler:
                 If e.CommandName = "edit" Then
                     Response.Redirect("blocked_rule.aspx?key=" + e.CommandArgument)
                 ElseIf e.CommandName = "remove" Then
-                    remove_profile(e.CommandArgument, Netshell_dx)
+                    remove_rule(e.CommandArgument, Netshell_dx)
                     module_global.service.set_config(module_global.netshell_user, module_global.netshell_password, Netshell_dx.GetXml)
                     Me.DataGridService.CurrentPageIndex = 0
                 End If
@@ -378,7 +378,7 @@ ErrorHandler:
     ''' key with no matching rule changes nothing and still returns True. On a runtime error the
     ''' function returns False, the default for Boolean.
     ''' </summary>
-    Public Function remove_profile(ByVal key As String, ByVal ds As netshell_ds) As Boolean
+    Public Function remove_rule(ByVal key As String, ByVal ds As netshell_ds) As Boolean
         On Error GoTo ErrorHandler
         Dim r As netshell_ds.tblBlockedRuleRow
         ' FindByid looks the rule up by the table's primary key.

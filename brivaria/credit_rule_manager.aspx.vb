@@ -66,7 +66,7 @@ error_handler:
     ''' The filter index decides which rules are shown: 0 shows all, 1 shows only active rules, and
     ''' any other index shows only inactive rules.
     ''' </summary>
-    Private Sub DropDownList_Profile_type_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DropDownList_Profile_Status.SelectedIndexChanged
+    Private Sub DropDownList_Profile_Status_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DropDownList_Profile_Status.SelectedIndexChanged
         On Error GoTo error_handler
         Dim ds As netshell_ds
         If DropDownList_Profile_Status.SelectedIndex = 0 Then
@@ -154,7 +154,7 @@ error_handler:
 
                     ' The row is removed from the fresh copy, and then the whole dataset is
                     ' written back as XML. Every rule in ds is sent, not just the one removed.
-                    remove_profile(e.CommandArgument, ds)
+                    remove_rule(e.CommandArgument, ds)
                     'commit changes
                     service.set_config(netshell_user, netshell_password, ds.GetXml())
                     ' A removal can leave the current page past the last page, so the grid goes
@@ -182,7 +182,7 @@ error_handler:
 
                     ' After the save, ds is fetched again below so the active filter runs over
                     ' what the service now holds.
-                    remove_profile(e.CommandArgument, ds)
+                    remove_rule(e.CommandArgument, ds)
                     'commit changes
                     service.set_config(netshell_user, netshell_password, ds.GetXml())
                     DataGridService.CurrentPageIndex = 0
@@ -221,7 +221,7 @@ error_handler:
 
                     ' After the save, ds is fetched again below so the inactive filter runs over
                     ' what the service now holds.
-                    remove_profile(e.CommandArgument, ds)
+                    remove_rule(e.CommandArgument, ds)
                     'commit changes
                     service.set_config(netshell_user, netshell_password, ds.GetXml())
                     DataGridService.CurrentPageIndex = 0
@@ -323,7 +323,7 @@ error_handler:
     ''' False only if an error jumps to error_handler, which reaches End Function with the default
     ''' value.
     ''' </summary>
-    Public Function remove_profile(ByVal key As String, ByVal ds As netshell_ds) As Boolean
+    Public Function remove_rule(ByVal key As String, ByVal ds As netshell_ds) As Boolean
         On Error GoTo error_handler
         ' FindByid looks the rule up by its primary key, and a key that is not found gives
         ' Nothing.

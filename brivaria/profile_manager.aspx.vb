@@ -153,7 +153,7 @@ ErrorHandler:
         Response.Redirect("error.aspx?description=" & Server.UrlEncode(Err.Description) & "&url=" & Server.UrlEncode(Request.Url.ToString()))
     End Sub
 
-    Private Sub DropDownList_Profile_type_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DropDownList_Profile_Status.SelectedIndexChanged
+    Private Sub DropDownList_Profile_Status_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DropDownList_Profile_Status.SelectedIndexChanged
         On Error GoTo ErrorHandler
 
         Dim ds_user As service.netshell.user_ds
